@@ -104,7 +104,7 @@ Public Class Form1
         Catch err As NullReferenceException
             MessageBox.Show("You Must Select a Namespace First", "No Namespace Selected", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch err As ManagementException
-            ComboBoxClasses.Text = err.Message
+            MsgBox(err.Message)
 
         End Try
 
@@ -203,9 +203,13 @@ Public Class Form1
 
     ''' <summary>
     ''' The three radio buttons share GroupBox1, and Form1_Load checks rbTextbox, so exactly one
-    ''' branch runs.
+    ''' branch runs once a namespace and a class are chosen.
     ''' </summary>
     Private Sub btnCreateCode_Click(sender As System.Object, e As System.EventArgs) Handles btnCreateCode.Click
+        If ComboBoxNamespaces.SelectedItem Is Nothing OrElse ComboBoxClasses.SelectedItem Is Nothing Then
+            MessageBox.Show("You Must Select a Namespace and a Class First", "No Class Selected", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
         If rbDatagridview.Checked = True Then
             CodeForDataGrid()
         ElseIf rbListBox.Checked = True Then

@@ -172,6 +172,7 @@ class Win32_Processor
         Find(Of ComboBox)("ComboBoxNamespaces").SelectedItem = "Root\CIMV2"
         Dim classes As ComboBox = Find(Of ComboBox)("ComboBoxClasses")
         classes.Items.Add("Win32_Missing")
+        Assert.Equal({"You Must Select a Namespace and a Class First"}, MessagesShownBy(Sub() Find(Of Button)("btnCreateCode").PerformClick()))
         Assert.Equal({"Not found"}, MessagesShownBy(Sub() classes.SelectedItem = "Win32_Missing"))
 
         IO.File.WriteAllText(repositoryFile, "")
