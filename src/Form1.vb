@@ -76,7 +76,6 @@ Public Class Form1
         tbCodeOutput.Clear()
         ComboBoxClasses.Items.Clear()
         lbproperties.Items.Clear()
-        Dim count As Integer = 0
 
         ComboBoxClasses.Text = "Searching..."
 
@@ -125,7 +124,6 @@ Public Class Form1
         ComboBoxClasses.Items.Clear()
         classescount = 0
         LabelClassesCount.Text = "Classes Found : 0"
-        Dim count As Integer = 0
 
 
         ComboBoxClasses.Text = "Searching..."
@@ -179,8 +177,6 @@ Public Class Form1
             ' unknown class raises an exception, which is shown by the Catch below.
             Dim oTest As New ManagementClass(New ManagementScope(comboboxnamespacesitem), _
                                     New ManagementPath(ComboBoxclassesselecteditem), Nothing)
-
-            Dim o As New ManagementClass(ComboBoxclassesselecteditem.ToString())
 
             Dim p As PropertyDataCollection = oTest.Properties
 
@@ -546,13 +542,7 @@ Public Class Form1
             Dim oTest As New ManagementClass(New ManagementScope(Comboboxnamespacesitem), _
                                     New ManagementPath(comboboxclassesselecteditem), Nothing)
 
-            Dim o As New ManagementClass(comboboxclassesselecteditem.ToString())
-
-
             Dim p As PropertyDataCollection = oTest.Properties
-
-            Dim col As New Collection
-
 
             ' Every property is scanned, and only the one whose name equals Propertyname sets the
             ' result.

@@ -96,11 +96,6 @@ Public Class ManagementClass
     Private ReadOnly Scope As ManagementScope
     Private ReadOnly ClassName As String
 
-    ''' <summary>A class in WMI's default namespace, Root\CIMV2.</summary>
-    Public Sub New(path As String)
-        Me.New(New ManagementScope("Root\CIMV2"), New ManagementPath(path), Nothing)
-    End Sub
-
     Public Sub New(scope As ManagementScope, path As ManagementPath, options As ObjectGetOptions)
         Me.Scope = scope
         ClassName = path.ClassName
