@@ -182,7 +182,7 @@ Public Class Form1
 
             For Each d As PropertyData In p
 
-                lbproperties.Items.Add(d.Name.ToString)
+                lbproperties.Items.Add(d.Name)
 
 
             Next
@@ -271,8 +271,8 @@ Public Class Form1
         stb.AppendLine("Dim searcher As New ManagementObjectSearcher( _")
         ' The namespace and class are written as string literals into the generated searcher, e.g.
         ' "Root\CIMV2" and "SELECT * FROM <class>".
-        stb.AppendLine("""" & Comboboxnamespacesitem.ToString() & """ , _")
-        stb.AppendLine("""" & "SELECT * FROM " & comboboxclassesselecteditem.ToString() & """)")
+        stb.AppendLine("""" & Comboboxnamespacesitem & """ , _")
+        stb.AppendLine("""" & "SELECT * FROM " & comboboxclassesselecteditem & """)")
         stb.AppendLine()
         stb.AppendLine("For Each queryObj As ManagementObject in searcher.Get()")
         stb.AppendLine()
@@ -296,7 +296,7 @@ Public Class Form1
         Dim effi As String = abc.TrimEnd(trim)
 
 
-        stb.AppendLine("DataGridView1.Rows.Add(" & effi.ToString & ")")
+        stb.AppendLine("DataGridView1.Rows.Add(" & effi & ")")
 
         stb.AppendLine()
         stb.AppendLine("Next")
@@ -365,8 +365,8 @@ Public Class Form1
 
         stb.AppendLine("Try")
         stb.AppendLine("Dim searcher As New ManagementObjectSearcher( _")
-        stb.AppendLine("""" & Comboboxnamespacesitem.ToString() & """ , _")
-        stb.AppendLine("""" & "SELECT * FROM " & comboboxclassesselecteditem.ToString() & """)")
+        stb.AppendLine("""" & Comboboxnamespacesitem & """ , _")
+        stb.AppendLine("""" & "SELECT * FROM " & comboboxclassesselecteditem & """)")
         stb.AppendLine()
 
         stb.AppendLine("For Each queryObj As ManagementObject in searcher.Get()")
@@ -444,8 +444,8 @@ Public Class Form1
 
         stb.AppendLine("Try")
         stb.AppendLine("Dim searcher As New ManagementObjectSearcher( _")
-        stb.AppendLine("""" & Comboboxnamespacesitem.ToString() & """ , _")
-        stb.AppendLine("""" & "SELECT * FROM " & comboboxclassesselecteditem.ToString() & """)")
+        stb.AppendLine("""" & Comboboxnamespacesitem & """ , _")
+        stb.AppendLine("""" & "SELECT * FROM " & comboboxclassesselecteditem & """)")
         stb.AppendLine()
 
         stb.AppendLine("For Each queryObj As ManagementObject in searcher.Get()")
@@ -581,7 +581,7 @@ Public Class Form1
                         s = stb.ToString
 
 
-                    ElseIf prop.Type = (CimType.DateTime) Then
+                    ElseIf prop.Type = CimType.DateTime Then
 
                         'NOT AN ARRAY
                         Dim stb As New System.Text.StringBuilder
@@ -595,7 +595,7 @@ Public Class Form1
                         'NOT AN ARRAY
 
                         Dim stb As New System.Text.StringBuilder
-                        stb.AppendLine("strbuilder.AppendLine(String.Format(""" + Propertyname.ToString + " : {0}"", queryObj(""" + Propertyname.ToString + """)))")
+                        stb.AppendLine("strbuilder.AppendLine(String.Format(""" + Propertyname + " : {0}"", queryObj(""" + Propertyname + """)))")
                         s = stb.ToString
 
                     End If
