@@ -288,15 +288,12 @@ Public Class Form1
 
         Next
 
-        Dim abc As String = stb2.ToString
-        Dim trim As Char = ","
-
         ' Drops the comma after the last value. Example: "queryObj (""Name"") ,queryObj (""Size"")
         ' ," ends in "...(""Size"") ".
-        Dim effi As String = abc.TrimEnd(trim)
+        Dim rowValues As String = stb2.ToString.TrimEnd(","c)
 
 
-        stb.AppendLine("DataGridView1.Rows.Add(" & effi & ")")
+        stb.AppendLine("DataGridView1.Rows.Add(" & rowValues & ")")
 
         stb.AppendLine()
         stb.AppendLine("Next")
