@@ -175,10 +175,10 @@ Public Class Form1
 
             ' Reading Properties binds the class in the chosen namespace. An empty selection or an
             ' unknown class raises an exception, which is shown by the Catch below.
-            Dim oTest As New ManagementClass(New ManagementScope(comboboxnamespacesitem), _
+            Dim selectedClass As New ManagementClass(New ManagementScope(comboboxnamespacesitem), _
                                     New ManagementPath(ComboBoxclassesselecteditem), Nothing)
 
-            Dim p As PropertyDataCollection = oTest.Properties
+            Dim p As PropertyDataCollection = selectedClass.Properties
 
             For Each d As PropertyData In p
 
@@ -211,7 +211,7 @@ Public Class Form1
         ElseIf rbListBox.Checked = True Then
             CodeForListBox()
         ElseIf rbTextbox.Checked = True Then
-            CodeForTexBox()
+            CodeForTextBox()
         End If
 
     End Sub
@@ -253,19 +253,19 @@ Public Class Form1
         stb.AppendLine()
         stb.AppendLine()
 
-        Dim rbtb As New System.Text.StringBuilder
+        Dim columnsBuilder As New System.Text.StringBuilder
 
         For Each x In selectedcolumnscollection
 
             ' The column order here and the value order in Rows.Add below both come from
             ' selectedcolumnscollection, so each value lands under its own column.
-            rbtb.AppendLine("DataGridView1.Columns.Add(""" & x.ToString & """, """ & x.ToString & """)")
+            columnsBuilder.AppendLine("DataGridView1.Columns.Add(""" & x.ToString & """, """ & x.ToString & """)")
 
         Next
 
 
         stb.AppendLine("DataGridView1.Columns.Clear()")
-        stb.AppendLine(rbtb.ToString())
+        stb.AppendLine(columnsBuilder.ToString())
         stb.AppendLine()
         stb.AppendLine("Try")
         stb.AppendLine("Dim searcher As New ManagementObjectSearcher( _")
@@ -279,18 +279,18 @@ Public Class Form1
 
 
         'GETTING PARAMETER VALUES TO SHOW ON DATAGRID
-        Dim stb2 As New System.Text.StringBuilder
+        Dim valuesBuilder As New System.Text.StringBuilder
 
         For Each X In selectedcolumnscollection
 
 
-            stb2.Append("queryObj (""" & X.ToString & """) ,")
+            valuesBuilder.Append("queryObj (""" & X.ToString & """) ,")
 
         Next
 
         ' Drops the comma after the last value. Example: "queryObj (""Name"") ,queryObj (""Size"")
         ' ," ends in "...(""Size"") ".
-        Dim rowValues As String = stb2.ToString.TrimEnd(","c)
+        Dim rowValues As String = valuesBuilder.ToString.TrimEnd(","c)
 
 
         stb.AppendLine("DataGridView1.Rows.Add(" & rowValues & ")")
@@ -410,7 +410,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub CodeForTexBox()
+    Private Sub CodeForTextBox()
 
 
 
@@ -521,7 +521,7 @@ Public Class Form1
 
         Dim s As String = String.Empty 'create an empty string to use again and again!
 
-        ' Clearing is harmless here because CodeForTexBox assigns the full output only after every
+        ' Clearing is harmless here because CodeForTextBox assigns the full output only after every
         ' BuildCode call has returned.
         tbCodeOutput.Clear()
 
@@ -536,10 +536,10 @@ Public Class Form1
             comboboxclassesselecteditem = ComboBoxClasses.SelectedItem.ToString
 
 
-            Dim oTest As New ManagementClass(New ManagementScope(Comboboxnamespacesitem), _
+            Dim selectedClass As New ManagementClass(New ManagementScope(Comboboxnamespacesitem), _
                                     New ManagementPath(comboboxclassesselecteditem), Nothing)
 
-            Dim p As PropertyDataCollection = oTest.Properties
+            Dim p As PropertyDataCollection = selectedClass.Properties
 
             ' Every property is scanned, and only the one whose name equals Propertyname sets the
             ' result.
@@ -559,20 +559,20 @@ Public Class Form1
                         ' and the Catch below shows the message and returns an empty string.
                         ' Example: "Capabilities" with index 2 gives the element variable
                         ' "apastr2".
-                        Dim StringA As String = Propertyname.Substring(1, 3) & "str" & Indexvalue.ToString
-                        stb.AppendLine("Dim " & StringA & " As String")
+                        Dim ElementVariable As String = Propertyname.Substring(1, 3) & "str" & Indexvalue.ToString
+                        stb.AppendLine("Dim " & ElementVariable & " As String")
                         ' Takes the first three letters plus "stb" and the index, e.g. "Capstb2".
                         ' The index keeps these names distinct when several array properties are
                         ' selected.
-                        Dim StringName As String = Propertyname.Substring(0, 3) & "stb" & Indexvalue.ToString
-                        stb.AppendLine("Dim " & StringName & " As New StringBuilder")
-                        stb.AppendLine("For Each " & StringA & " In (queryObj(""" & Propertyname & """))")
+                        Dim BuilderVariable As String = Propertyname.Substring(0, 3) & "stb" & Indexvalue.ToString
+                        stb.AppendLine("Dim " & BuilderVariable & " As New StringBuilder")
+                        stb.AppendLine("For Each " & ElementVariable & " In (queryObj(""" & Propertyname & """))")
 
                         ' Every element is followed by a comma, so the joined text keeps a
                         ' trailing one, e.g. "a,b,".
-                        stb.AppendLine(StringName & ".Append((" & StringA & ") &"","")")
+                        stb.AppendLine(BuilderVariable & ".Append((" & ElementVariable & ") &"","")")
                         stb.AppendLine("Next")
-                        stb.AppendLine("str" & Propertyname & " = " & StringName & ".ToString")
+                        stb.AppendLine("str" & Propertyname & " = " & BuilderVariable & ".ToString")
                         stb.AppendLine("strbuilder.AppendLine(""" & Propertyname & ": "" & str" & Propertyname & ")")
 
                         s = stb.ToString
