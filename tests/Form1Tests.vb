@@ -1,8 +1,8 @@
 ''' <summary>
-''' One test for each job of shared/JOBS.md, then the error paths they rest on. Each test opens
+''' One test for each thing the program does, then the error paths they rest on. Each test opens
 ''' Form1 on a MOF repository file of its own, read by the WMI stand-in in stubs/.
 ''' </summary>
-Public Class JobTests
+Public Class Form1Tests
     Implements IDisposable
 
     Private Const Sample As String = "
